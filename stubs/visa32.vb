@@ -76,7 +76,7 @@ Module visa32
 
     Public Function viOpenDefaultRM(ByRef sesn As Integer) As Integer
         If Instruments.Count = 0 Then
-            Dim folder As String = IO.Path.GetDirectoryName(GetType(visa32).Assembly.Location)
+            Dim folder As String = AppDomain.CurrentDomain.BaseDirectory
             For Each line As String In IO.File.ReadAllLines(IO.Path.Combine(folder, "instruments.txt"))
                 Dim equals As Integer = line.IndexOf("="c)
                 If equals > 0 Then Instruments(line.Substring(0, equals).Trim()) = New Instrument With {.Idn = line.Substring(equals + 1).Trim()}
