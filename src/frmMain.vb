@@ -238,9 +238,9 @@ err_handler:
         Dim tmpstr As String
         Dim SendByte() As Byte
         Dim count1 As Integer
-        ' This local Short hides the status field. Sout below still sets the field, not this
+        ' This local Integer hides the status field. Sout below still sets the field, not this
         ' variable.
-        Dim status As Short
+        Dim status As Integer
         txtError.Visible = False
         cmdSend.Enabled = False
         cmdRead.Enabled = False
@@ -564,7 +564,7 @@ err_handler:
         End Try
 
     End Sub
-    Private Sub combCmd_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub combCmd_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles combCmd.KeyPress
 
         Try
             If e.KeyChar = Chr(13) Then
