@@ -68,10 +68,11 @@ Module visa32
         Return LastHandle
     End Function
 
-    Private Function SessionOf(ByVal vi As Integer) As Session
+    ''' <summary>The object behind a handle, or Nothing where the handle holds no T.</summary>
+    Private Function ObjectOf(Of T As Class)(ByVal handle As Integer) As T
         Dim item As Object = Nothing
-        Objects.TryGetValue(vi, item)
-        Return TryCast(item, Session)
+        Objects.TryGetValue(handle, item)
+        Return TryCast(item, T)
     End Function
 
     Public Function viOpenDefaultRM(ByRef sesn As Integer) As Integer
@@ -106,9 +107,7 @@ Module visa32
     End Function
 
     Public Function viFindNext(ByVal findList As Integer, ByVal desc As Text.StringBuilder) As Integer
-        Dim item As Object = Nothing
-        Objects.TryGetValue(findList, item)
-        Dim found As Queue(Of String) = TryCast(item, Queue(Of String))
+        Dim found As Queue(Of String) = ObjectOf(Of Queue(Of String))(findList)
         If found Is Nothing Then Return VI_ERROR_INV_OBJECT
         If found.Count = 0 Then Return VI_ERROR_RSRC_NFOUND
         desc.Clear().Append(found.Dequeue())
@@ -127,7 +126,7 @@ Module visa32
     End Function
 
     Public Function viSetAttribute(ByVal vi As Integer, ByVal attribute As Integer, ByVal value As Integer) As Integer
-        Dim s As Session = SessionOf(vi)
+        Dim s As Session = ObjectOf(Of Session)(vi)
         If s Is Nothing Then Return VI_ERROR_INV_OBJECT
         s.Attributes(attribute) = value
         Return VI_SUCCESS
@@ -137,7 +136,7 @@ Module visa32
     ''' Messages end at LF. Other control characters are dropped.
     ''' </summary>
     Public Function viWrite(ByVal vi As Integer, ByVal buf() As Byte, ByVal count As Integer, ByRef retCount As Integer) As Integer
-        Dim s As Session = SessionOf(vi)
+        Dim s As Session = ObjectOf(Of Session)(vi)
         If s Is Nothing Then Return VI_ERROR_INV_OBJECT
         retCount = Math.Min(count, buf.Length)
         For i As Integer = 0 To retCount - 1
@@ -156,7 +155,7 @@ Module visa32
     ''' times out at once.
     ''' </summary>
     Public Function viRead(ByVal vi As Integer, ByVal buf() As Byte, ByVal count As Integer, ByRef retCount As Integer) As Integer
-        Dim s As Session = SessionOf(vi)
+        Dim s As Session = ObjectOf(Of Session)(vi)
         If s Is Nothing Then Return VI_ERROR_INV_OBJECT
         retCount = 0
         If s.Inst.Replies.Count = 0 Then Return VI_ERROR_TMO
@@ -167,13 +166,14 @@ Module visa32
     End Function
 
     Public Function viStatusDesc(ByVal vi As Integer, ByVal status As Integer, ByVal desc As Text.StringBuilder) As Integer
+        Dim text As String = "Unknown status code. "
         Select Case status
-            Case VI_SUCCESS : desc.Clear().Append("Operation completed successfully. ")
-            Case VI_ERROR_INV_OBJECT : desc.Clear().Append("Invalid session or object reference. ")
-            Case VI_ERROR_RSRC_NFOUND : desc.Clear().Append("Resource not found. ")
-            Case VI_ERROR_TMO : desc.Clear().Append("Timeout expired before the operation completed. ")
-            Case Else : desc.Clear().Append("Unknown status code. ")
+            Case VI_SUCCESS : text = "Operation completed successfully. "
+            Case VI_ERROR_INV_OBJECT : text = "Invalid session or object reference. "
+            Case VI_ERROR_RSRC_NFOUND : text = "Resource not found. "
+            Case VI_ERROR_TMO : text = "Timeout expired before the operation completed. "
         End Select
+        desc.Clear().Append(text)
         Return VI_SUCCESS
     End Function
 End Module

@@ -25,6 +25,12 @@ Public Class FormTests
         control.GetType().GetMethod(method, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(control, {e})
     End Sub
 
+    Private Sub OpenTcpip()
+        form.optRes1.PerformClick()
+        form.txtIPAddr.Text = "127.0.0.1"
+        form.cmdLinki.PerformClick()
+    End Sub
+
     Private Sub OpenGpib(ByVal address As String)
         form.optRes2.PerformClick()
         form.combDev.Text = address
@@ -76,9 +82,7 @@ Public Class FormTests
     Public Sub TcpipOpenReadsIdentityAndNeedsAResourceType()
         form.cmdLinki.PerformClick()
         Assert.Equal("*** Error: Resource Type not selected", form.txtError.Text)
-        form.optRes1.PerformClick()
-        form.txtIPAddr.Text = "127.0.0.1"
-        form.cmdLinki.PerformClick()
+        OpenTcpip()
         Assert.Equal("Found Test Instruments, 2399, 1001, 1.0", form.txtResults.Text)
         Assert.True(form.lbliLinked.Visible)
         Assert.Equal({"Test Instruments", "2399", "1001"}, {form.Company, form.ThisModel, form.SerNum})
@@ -132,9 +136,7 @@ Public Class FormTests
 
     <Fact>
     Public Sub LoadTableChecksEsrAfterEachCommand()
-        form.optRes1.PerformClick()
-        form.txtIPAddr.Text = "127.0.0.1"
-        form.cmdLinki.PerformClick()
+        OpenTcpip()
         LoadTable("bad.csv", "VOLT 5", "BOGUS")
         Assert.StartsWith("Load failed", form.txtResults.Text)
         Assert.Contains("BOGUS Command has ESR error of 32", form.txtResults.Text)
@@ -146,9 +148,7 @@ Public Class FormTests
 
     <Fact>
     Public Sub SaveStoresTheLoadedConfiguration()
-        form.optRes1.PerformClick()
-        form.txtIPAddr.Text = "127.0.0.1"
-        form.cmdLinki.PerformClick()
+        OpenTcpip()
         LoadTable("good.csv", "VOLT 5")
         form.cmdSave.PerformClick()
         Assert.Equal("Save operation complete.  Reboot the UUT now", form.txtResults.Text)
