@@ -113,8 +113,8 @@ Friend Class frmMain
         combCmd.Items.Insert(0, "*esr?")
         combCmd.Items.Insert(1, "*idn?")
         combCmd.Items.Insert(2, "*stb?")
-        ' Sets room for the text viStatusDesc writes back.
-        strVisaErr.Capacity = 100
+        ' Sets room for the text viStatusDesc writes back; VISA needs 256.
+        strVisaErr.Capacity = 256
         path = "C:"
         Dim strCurrentDir As String
         Dim intLen As Integer
@@ -152,6 +152,7 @@ err_handler:
         optRes3.Checked = False
         ResType = "TCPIP"
         txtIPAddr.Text = "192.168.0.254"
+        combInst.Items.Clear()
         combInst.Items.Insert(0, "inst0")
         combInst.Items.Insert(1, "inst1")
         combInst.SelectedIndex = 0
@@ -163,11 +164,13 @@ err_handler:
         optRes1.Checked = False
         optRes3.Checked = False
         ResType = "GPIB"
+        combDev.Items.Clear()
         For i = 1 To 30
             combDev.Items.Insert(i - 1, i)
         Next i
         combDev.Items.IndexOf(3)
         txtIPAddr.Text = ""
+        combInst.Items.Clear()
         combInst.Items.Insert(0, "")
         combInst.Items.IndexOf(0)
     End Sub
@@ -180,11 +183,12 @@ err_handler:
         optRes1.Checked = False
         optRes2.Checked = False
         ResType = "VISA"
+        combVRsrc.Items.Clear()
         ' The VISA pattern "?*INSTR" matches every INSTR resource.
         x = "?*INSTR"
-        ' The space-filled initial text sizes the buffer that receives the resource name. The name
+        ' The capacity sizes the buffer that receives the resource name; VISA needs 256. The name
         ' ends at the first null character.
-        strMatch = New System.Text.StringBuilder("                                                 ")
+        strMatch = New System.Text.StringBuilder(256)
         status = visa32.viFindRsrc(defrm, x, fmatch_handle, fmatch, strMatch)
 
         If status < visa32.VI_SUCCESS Then
@@ -204,7 +208,7 @@ err_handler:
             ' viFindRsrc already returned the first match, so only fmatch - 1 more come from
             ' viFindNext.
             For i = 1 To fmatch - 1
-                strMatch = New System.Text.StringBuilder("                                                 ")
+                strMatch = New System.Text.StringBuilder(256)
                 status = viFindNext(fmatch_handle, strMatch)
                 If status < visa32.VI_SUCCESS Then
                     GoTo err_handler
@@ -376,14 +380,15 @@ err_handler:
 
     End Sub
     ''' <summary>
-    ''' Busy-waits on Timer, which counts seconds since midnight. The UI thread is blocked for the
-    ''' whole delay given in seconds.
+    ''' Waits on a Stopwatch, sleeping between checks. The UI thread is blocked for the whole delay
+    ''' given in seconds.
     ''' </summary>
     Public Sub Tdelay(ByRef delaytime As Double)
         Try
-            Dim StartTime As Double
-            StartTime = Microsoft.VisualBasic.DateAndTime.Timer
-            Do Until Microsoft.VisualBasic.DateAndTime.Timer >= StartTime + delaytime
+            Dim StartTime As Stopwatch
+            StartTime = Stopwatch.StartNew()
+            Do Until StartTime.Elapsed.TotalSeconds >= delaytime
+                System.Threading.Thread.Sleep(10)
             Loop
             Exit Sub
         Catch e As Exception
@@ -499,18 +504,18 @@ err_handler:
                 Do While InStr(RecStr, Chr(13)) <> 0
                     Dim CRPtr As Short : CRPtr = InStr(RecStr, Chr(13))
                     If CRPtr = 1 Then
-                        RecStr = "<cr>" & Mid(RecStr, 2, RecLen - 2)
+                        RecStr = "<cr>" & Mid(RecStr, 2)
                     Else
-                        RecStr = Mid(RecStr, 1, CRPtr - 1) + "<cr>" + Mid(RecStr, CRPtr + 1, (RecLen - CRPtr) - 1)
+                        RecStr = Mid(RecStr, 1, CRPtr - 1) + "<cr>" + Mid(RecStr, CRPtr + 1)
                     End If
                 Loop
                 RecLen = Len(RecStr)
                 Do While InStr(RecStr, Chr(10)) <> 0
                     Dim LFPtr As Short : LFPtr = InStr(RecStr, Chr(10))
                     If LFPtr = 1 Then
-                        RecStr = "<lf>" & Mid(RecStr, 2, RecLen - 2)
+                        RecStr = "<lf>" & Mid(RecStr, 2)
                     Else
-                        RecStr = Mid(RecStr, 1, LFPtr - 1) + "<lf>" + Mid(RecStr, LFPtr + 1, (RecLen - LFPtr) - 1)
+                        RecStr = Mid(RecStr, 1, LFPtr - 1) + "<lf>" + Mid(RecStr, LFPtr + 1)
                     End If
                 Loop
             End If
@@ -670,6 +675,7 @@ err_handler:
         End If
 
         If Not ImageList2.Images.ContainsKey(argKey) Then
+            ImageList2.Images.Add(argKey, Module1.GetShellopenIconAsImage(argPath))
             ImageList2.Images.Add(argKey + "-open", Module1.GetShellopenIconAsImage(argPath))
         End If
         Return argKey
@@ -745,10 +751,9 @@ err_handler:
         Sout(Cmdstr)
         ErrCount = 0
         cmdSave.Enabled = False
-        ' ToString gives "TreeNode: " plus the node text, and the text is only the bare file name,
-        ' not the full path kept in Tag. The parser therefore opens the name relative to the
-        ' current directory. For example, "TreeNode: cmds.csv" has its colon at 9, so Mid from 11
-        ' yields "cmds.csv".
+        ' ToString gives "TreeNode: " plus the node text, the bare file name. For example,
+        ' "TreeNode: cmds.csv" has its colon at 9, so Mid from 11 yields "cmds.csv". The parser
+        ' opens the full path kept in Tag.
         tmpdata = TreeView1.SelectedNode.ToString
         n = InStr(tmpdata, ":")
         tmpdata = Mid(tmpdata, n + 2, Len(tmpdata) - n)
@@ -761,7 +766,7 @@ err_handler:
 
         'read csv file
         '0-model, 1-file title
-        Using MyReader As New Microsoft.VisualBasic.FileIO.TextFieldParser(tmpdata)
+        Using MyReader As New Microsoft.VisualBasic.FileIO.TextFieldParser(CStr(TreeView1.SelectedNode.Tag))
             MyReader.TextFieldType = Microsoft.VisualBasic.FileIO.FieldType.Delimited
             MyReader.SetDelimiters(",")
             Dim Fields() As String
@@ -854,8 +859,8 @@ err_handler:
             txtResults.Text = "Loading commands into the device"
             txtResults.Refresh()
             For n = 1 To MaxCmdCount
-                Do While Not MyReader.EndOfData
-                    ' A malformed command line is caught below and skipped without a message, and
+                Do While Not MyReader.EndOfData And n <= MaxCmdCount
+                    ' A malformed command line is caught below, listed and counted as an error, and
                     ' loading goes on with the next line.
                     Try
                         Cmdstr = ""
@@ -876,6 +881,7 @@ err_handler:
 
                         Sout(Cmdstr)
                         If ErrFlg Then
+                            ErrCount = ErrCount + 1
                             System.Console.Beep()
                             If MsgBox("Sout error.  Check Command Table for errors.", MsgBoxStyle.OkCancel, "Sout Error") = MsgBoxResult.Cancel Then
                                 cmdLoadTable.Enabled = False
@@ -899,10 +905,13 @@ err_handler:
                         End If
                         n = n + 1
                     Catch ex As Microsoft.VisualBasic.FileIO.MalformedLineException
+                        txtResults.Text = txtResults.Text & NL & ex.Message
+                        ErrCount = ErrCount + 1
                     End Try
                 Loop
             Next
-            ' Success requires no ESR error on any command sent. Save is offered only then.
+            ' Success requires no failed or malformed command and no ESR error. Save is offered only
+            ' then.
             If ErrFlg = 0 And ErrCount = 0 Then
                 txtResults.Text = "File successfully loaded, press the Save Configuration button now to save the new configuration" & NL & txtResults.Text
                 cmdSave.Enabled = True
@@ -917,8 +926,7 @@ err_handler:
     End Sub
     ''' <summary>
     ''' Sends one command terminated with LF. Only when the text contains "?" does it read a reply
-    ''' into Rdg. Failures are shown in txtError and leave Rdg as it was; nothing is returned to the
-    ''' caller.
+    ''' into Rdg. Failures are shown in txtError, set ErrFlg to 1 and leave Rdg as it was.
     ''' </summary>
     Public Sub Sout(ByRef Soutstring As String)
         Dim numbytes As Integer
@@ -929,6 +937,7 @@ err_handler:
         Dim SendByte() As Byte
         Dim tmpdg As System.Text.ASCIIEncoding = New System.Text.ASCIIEncoding()
 
+        ErrFlg = 0
         txtError.Visible = False
         tmpstr = Soutstring & vbLf
         SendByte = dg.GetBytes(tmpstr)
@@ -983,6 +992,7 @@ err_handler:
         Exit Sub
 
 err_handler:
+        ErrFlg = 1
         visa32.viStatusDesc(defrm, status, strVisaErr)
         Errstr = strVisaErr.ToString
         txtError.Text = "*** Error: " & Errstr & "VISA Error Message"
@@ -1000,6 +1010,7 @@ err_handler:
         ' 6-second wait follows because no completion is queried.
         Cmdstr = "*SAV 0"
         Sout(Cmdstr)
+        If ErrFlg Then Exit Sub
         Tdelay(6)
         txtResults.Text = "Save operation complete.  Reboot the UUT now"
         cmdLoadTable.Enabled = False

@@ -49,10 +49,29 @@ Public Class FormTests
         Raise(form.TreeView1, "OnNodeMouseClick", New TreeNodeMouseClickEventArgs(node, MouseButtons.Left, 1, 0, 0))
     End Sub
 
+    ''' <summary>Writes a table at a path such as "tables/cmds.csv", picks it in the tree and loads it.</summary>
     Private Sub LoadTable(ByVal name As String, ByVal ParamArray commands() As String)
         File.WriteAllLines(name, {"2399,", commands.Length & ",,0"}.Concat(commands))
-        ClickNode(ExpandRoot().Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = name))
+        Dim node As TreeNode = ExpandRoot()
+        For Each part As String In name.Split("/"c)
+            node.Expand()
+            node = node.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = part)
+        Next
+        ClickNode(node)
         form.cmdLoadTable.PerformClick()
+    End Sub
+
+    ''' <summary>Runs an action, giving each message box it shows the answer.</summary>
+    Private Shared Sub Answering(ByVal answer As DialogResult, ByVal action As Action)
+        Using timer As New Timer With {.Interval = 100}
+            AddHandler timer.Tick, Sub()
+                                       For Each box As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToArray()
+                                           box.DialogResult = answer
+                                       Next
+                                   End Sub
+            timer.Start()
+            action()
+        End Using
     End Sub
 
     <Fact>
@@ -144,6 +163,13 @@ Public Class FormTests
         LoadTable("good.csv", "VOLT 5", "OUTP ON")
         Assert.StartsWith("File successfully loaded", form.txtResults.Text)
         Assert.True(form.cmdSave.Enabled)
+        ' A query that gets no reply fails the load even when later commands load.
+        Answering(DialogResult.OK, Sub() LoadTable("text.csv", "DISP:TEXT Ready?", "OUTP ON"))
+        Assert.StartsWith("Load failed", form.txtResults.Text)
+        Assert.False(form.cmdSave.Enabled)
+        Directory.CreateDirectory("tables")
+        LoadTable("tables/sub.csv", "VOLT 5")
+        Assert.StartsWith("File successfully loaded", form.txtResults.Text)
     End Sub
 
     <Fact>
