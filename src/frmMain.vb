@@ -498,7 +498,6 @@ err_handler:
                     End If
                 End If
             Else
-                Dim RecLen As Short : RecLen = Len(RecStr)
                 ' Each CR is replaced by the visible marker "<cr>", so the loop ends when no raw
                 ' CR is left. The LF loop below does the same with "<lf>".
                 Do While InStr(RecStr, Chr(13)) <> 0
@@ -509,7 +508,6 @@ err_handler:
                         RecStr = Mid(RecStr, 1, CRPtr - 1) + "<cr>" + Mid(RecStr, CRPtr + 1)
                     End If
                 Loop
-                RecLen = Len(RecStr)
                 Do While InStr(RecStr, Chr(10)) <> 0
                     Dim LFPtr As Short : LFPtr = InStr(RecStr, Chr(10))
                     If LFPtr = 1 Then
@@ -675,8 +673,9 @@ err_handler:
         End If
 
         If Not ImageList2.Images.ContainsKey(argKey) Then
-            ImageList2.Images.Add(argKey, Module1.GetShellopenIconAsImage(argPath))
-            ImageList2.Images.Add(argKey + "-open", Module1.GetShellopenIconAsImage(argPath))
+            Dim shellImage As Image = Module1.GetShellopenIconAsImage(argPath)
+            ImageList2.Images.Add(argKey, shellImage)
+            ImageList2.Images.Add(argKey + "-open", shellImage)
         End If
         Return argKey
     End Function
