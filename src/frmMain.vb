@@ -238,7 +238,7 @@ err_handler:
         ' The local vi hides the field of the same name; only udlink keeps the session after this
         ' method.
         Dim vi, i, j, numbytes As Integer
-        Dim utf7 As System.Text.UTF8Encoding = New System.Text.UTF8Encoding()
+        Dim utf8 As System.Text.UTF8Encoding = New System.Text.UTF8Encoding()
         Dim tmpstr As String
         Dim SendByte() As Byte
         Dim count1 As Integer
@@ -322,7 +322,7 @@ err_handler:
                 ' A single byte of value 6 is written only on ASRL links, right after the baud
                 ' rate is set.
                 tmpstr = Chr(6)
-                SendByte = utf7.GetBytes(tmpstr)
+                SendByte = utf8.GetBytes(tmpstr)
                 count1 = Len(tmpstr)
                 status = visa32.viWrite(udlink, SendByte, count1, numbytes)
                 If status < visa32.VI_SUCCESS Then
@@ -410,7 +410,7 @@ err_handler:
 
     Private Sub cmdSend_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSend.Click
         Dim i As Integer
-        Dim utf7 As System.Text.UTF8Encoding = New System.Text.UTF8Encoding()
+        Dim utf8 As System.Text.UTF8Encoding = New System.Text.UTF8Encoding()
 
         txtError.Visible = False
         Dim tmpstr As String = combCmd.Text
@@ -425,7 +425,7 @@ err_handler:
         'send it
         tmpstr = tmpstr & vbLf
         Dim SendByte() As Byte
-        SendByte = utf7.GetBytes(tmpstr)
+        SendByte = utf8.GetBytes(tmpstr)
         i = Len(tmpstr)
         status = visa32.viWrite(udlink, SendByte, i, numbytes)
         If status < visa32.VI_SUCCESS Then
@@ -451,22 +451,22 @@ err_handler:
 
     End Sub
     Private Sub cmdRead_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRead.Click
-        Dim dg As System.Text.UTF8Encoding
-        Dim tmpdg As System.Text.ASCIIEncoding
+        Dim utf8 As System.Text.UTF8Encoding
+        Dim ascii As System.Text.ASCIIEncoding
         Dim RecByte() As Byte
         Dim RecStr As String
 
         Dim i As Integer
         Dim count As Integer
 
-        dg = New System.Text.UTF8Encoding()
-        tmpdg = New System.Text.ASCIIEncoding()
+        utf8 = New System.Text.UTF8Encoding()
+        ascii = New System.Text.ASCIIEncoding()
         txtError.Visible = False
 
         Flags = 0
         ' viRead reads at most 100 bytes into this space-filled buffer. count receives the number
         ' actually read, terminators included.
-        RecByte = dg.GetBytes(Space(100))
+        RecByte = utf8.GetBytes(Space(100))
         count = 100
 
         i = 100
@@ -481,7 +481,7 @@ err_handler:
             GoTo err_handler
         Else
             MsgSentFlg = 1
-            RecStr = tmpdg.GetString(RecByte)
+            RecStr = ascii.GetString(RecByte)
             'remove uneeded terminators
             'find cr
             'id cr at end of string, remove
@@ -932,14 +932,14 @@ err_handler:
         Dim tmpstr As String
 
         Dim count As Integer
-        Dim dg As System.Text.UTF8Encoding = New System.Text.UTF8Encoding()
+        Dim utf8 As System.Text.UTF8Encoding = New System.Text.UTF8Encoding()
         Dim SendByte() As Byte
-        Dim tmpdg As System.Text.ASCIIEncoding = New System.Text.ASCIIEncoding()
+        Dim ascii As System.Text.ASCIIEncoding = New System.Text.ASCIIEncoding()
 
         ErrFlg = 0
         txtError.Visible = False
         tmpstr = Soutstring & vbLf
-        SendByte = dg.GetBytes(tmpstr)
+        SendByte = utf8.GetBytes(tmpstr)
         numbytes = Len(tmpstr)
         status = viWrite(udlink, SendByte, numbytes, count)
         If status < visa32.VI_SUCCESS Then
@@ -955,7 +955,7 @@ err_handler:
             Dim RecStr As String
             ' The receive buffer is 100 bytes. A longer reply is cut at 100, and unfilled bytes
             ' stay as spaces for RTrim to remove.
-            RecByte = dg.GetBytes(Space(100))
+            RecByte = utf8.GetBytes(Space(100))
             Dim tmp As Integer
             Dim fullcount As Integer
             tmp = 100
@@ -966,7 +966,7 @@ err_handler:
                 GoTo err_handler
             Else
                 MsgSentFlg = 1
-                RecStr = tmpdg.GetString(RecByte)
+                RecStr = ascii.GetString(RecByte)
                 'remove uneeded terminators
                 'find cr
                 'id cr at end of string, remove
