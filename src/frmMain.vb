@@ -132,8 +132,8 @@ Friend Class frmMain
 
         System.IO.Directory.SetCurrentDirectory(path)
 
-        ' RootPath gets the directory from before the change. UserControl1_Load reads the current
-        ' directory again, so the tree root depends on which Load handler runs first.
+        ' RootPath gets the directory from before the change. frmMain_LoadTreeRoot reads the
+        ' current directory again, so the tree root depends on which Load handler runs first.
         mRootPath = strCurrentDir
         Me.HelpButton = True
 
@@ -385,9 +385,9 @@ err_handler:
     ''' </summary>
     Public Sub Tdelay(ByRef delaytime As Double)
         Try
-            Dim StartTime As Stopwatch
-            StartTime = Stopwatch.StartNew()
-            Do Until StartTime.Elapsed.TotalSeconds >= delaytime
+            Dim Clock As Stopwatch
+            Clock = Stopwatch.StartNew()
+            Do Until Clock.Elapsed.TotalSeconds >= delaytime
                 System.Threading.Thread.Sleep(10)
             Loop
             Exit Sub
@@ -605,7 +605,7 @@ err_handler:
         System.Diagnostics.Process.Start(strChmPath + "\VISACmdLoader_Help_File.chm")
     End Sub
 
-    Private Sub UserControl1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmMain_LoadTreeRoot(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' The "*DUMMY*" child makes the root expandable. Real children are built only in
         ' BeforeExpand.
