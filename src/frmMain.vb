@@ -117,7 +117,6 @@ Friend Class frmMain
         strVisaErr.Capacity = 256
         path = "C:"
         Dim strCurrentDir As String
-        Dim intLen As Integer
 
         ' Find Bin directory in root path
         strCurrentDir = System.IO.Directory.GetCurrentDirectory
@@ -125,8 +124,7 @@ Friend Class frmMain
         ' Keeps the path up to and including the backslash before "bin". For example,
         ' "C:\Proj\bin\Debug" has "\bin" at 8, giving "C:\Proj\". Without "\bin", path stays "C:".
         If InStr(strCurrentDir, "\bin") <> 0 Then
-            intLen = Len(strCurrentDir)
-            path = Strings.Left(strCurrentDir, intLen - (intLen - InStr(strCurrentDir, "\bin")))
+            path = Strings.Left(strCurrentDir, InStr(strCurrentDir, "\bin"))
         End If
 
 
@@ -198,8 +196,6 @@ err_handler:
         If fmatch = 0 Then
             combVRsrc.Text = "None Found"
         Else
-            x = ""
-
             x = strMatch.ToString()
             If InStr(x, Chr(0)) Then
                 x = Strings.Left(x, InStr(x, Chr(0)) - 1)
@@ -234,7 +230,7 @@ err_handler:
     End Sub
     Private Sub cmdLinki_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdLinki.Click
 
-        Dim GPIBtmpstr, GPIBtmpstr1 As String
+        Dim GPIBtmpstr1 As String
         ' The local vi hides the field of the same name; only udlink keeps the session after this
         ' method.
         Dim vi, i, j, numbytes As Integer
@@ -264,8 +260,7 @@ err_handler:
         'Make sure resource name is ok before trying Open link
         If ResType = "TCPIP" Then
             Device = combInst.Text
-            GPIBtmpstr = txtIPAddr.Text
-            Cmdstr = "TCPIP::" & GPIBtmpstr & "::" & Device & "::" & "INSTR"
+            Cmdstr = "TCPIP::" & txtIPAddr.Text & "::" & Device & "::" & "INSTR"
 
         ElseIf ResType = "GPIB" Then
             i = Len(combDev.Text)
@@ -720,30 +715,17 @@ err_handler:
         'reads csv file, applies commands and verifies status of commands
         'when finished press cmdsave button to save the new command table data
         Dim tmpdata As String = ""
-        Dim tmpstr As String = ""
-        Dim Thisval As String = ""
-        Dim Thisval1 As String = ""
         Dim ModelStr As String = ""
-        Dim Lenstr, Namestr, Filetitle, StartupFile As String
+        Dim Namestr, Filetitle As String
         Dim i, n, MaxCmdCount As Integer
         Dim delayTime As Double
-        Dim PendTest, ESR As String
-        Dim PendOp As String = ""
+        Dim ESR As String
         Dim ErrCount As Integer
-        Dim tstr As String
         MaxCmdCount = 4096
-        Dim Cmd, Q As String
 
-        Thisval = ""
-        Thisval1 = ""
         Namestr = ""
         Filetitle = ""
-        PendTest = ""
         ModelStr = ""
-        tstr = ""
-        Cmd = ""
-        Q = ""
-        PendOp = ""
         ' Reading *ESR? clears the IEEE 488.2 event status register. Each ESR read after a command
         ' then reflects only that command.
         Cmdstr = "*ESR?"
